@@ -277,7 +277,7 @@ Partial Class Inventory_ImportStockCountFromFile
         strHTML.Append("<tr>")
         strHTML.Append("<td colspan=""11"">")
         strHTML.Append("<div class=""pagination"">")
-        strHTML.Append("<span>View  " & dbpageCurrentRow + 1 & "-" & dbpageEndRow + 1 & " of " & Format(RecordCount, "#,##0") & "</span>  ")
+        strHTML.Append("<span>View  " & Math.Min(dbpageCurrentRow + 1, RecordCount) & "-" & Math.Min(dbpageEndRow + 1, RecordCount) & " of " & Format(RecordCount, "#,##0") & "</span>  ")
 
         strHTML.Append("<span>  Page</span>")
         strHTML.Append("<select name=""ddlDisplay"" id=""ddlDisplay"" style=""width:50px;"" onchange=""submit()"">")
@@ -331,12 +331,13 @@ Partial Class Inventory_ImportStockCountFromFile
 
     Protected Sub btnUpload_Click(sender As Object, e As EventArgs) Handles btnUpload.Click
         Dim connStr As String = ""
+        Dim FilePath As String = ""
         Try
             If FileUpload1.HasFile Then
                 Dim Extension As String = Path.GetExtension(FileUpload1.PostedFile.FileName)
                 Dim FileName As String = Guid.NewGuid().ToString("N") & Extension
 
-                Dim FilePath As String = Server.MapPath("~/App_Data/" + FileName)
+                FilePath = Server.MapPath("~/App_Data/" + FileName)
                 FileUpload1.SaveAs(FilePath)
 
                 Dim isExcel As Boolean = False
@@ -397,8 +398,10 @@ Partial Class Inventory_ImportStockCountFromFile
             End If
 
         Catch ex As Exception
-            Page.ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!เกิดข้อผิลพลาดในการ  Upload File :" & ex.Message.ToString().Replace("'", "") & "');", True)
+            Page.ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!เกิดข้อผิลพลาดในการ  Upload File :" & System.Web.HttpUtility.JavaScriptStringEncode(ex.Message.ToString()) & "');", True)
             responseText.InnerHtml = ""
+        Finally
+            If (File.Exists(FilePath)) Then File.Delete(FilePath)
         End Try
     End Sub
 
@@ -429,14 +432,14 @@ Partial Class Inventory_ImportStockCountFromFile
         Try
             If (POSInventoryPOROModule.POSInventoryPOROModule.StockCount_AddDocDetailFromStockCountList(objDB, objCnn, documentID, documentShopID, stockCountList, errorText)) Then
 
-                Dim urlIframe As String = requestFormID & ".aspx?Action=1" & pms_url
+                Dim urlIframe As String = System.Web.HttpUtility.UrlEncode(requestFormID) & ".aspx?Action=1" & pms_url
                 Dim js As String = "window.parent.opener.document.location.href='" & System.Web.HttpUtility.JavaScriptStringEncode(urlIframe) & "';window.close();"
                 Me.Page.ClientScript.RegisterStartupScript(Me.GetType(), "KEY", js, True)
             Else
                 Page.ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!เกิดข้อผิลพลาดในการ Import File : " & System.Web.HttpUtility.JavaScriptStringEncode(errorText) & "');", True)
             End If
         Catch ex As Exception
-            Page.ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!เกิดข้อผิลพลาดในการ Import File : " & ex.Message.ToString().Replace("'", "") & "');", True)
+            Page.ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!เกิดข้อผิลพลาดในการ Import File : " & System.Web.HttpUtility.JavaScriptStringEncode(ex.Message.ToString()) & "');", True)
         End Try
 
     End Sub

@@ -32,6 +32,15 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub ImportSendsTheOpenerOnlyToAPageBesideThisOne()
+        Dim page As New PageBrowser(UploadTests.Query.Replace("requestFormID=StockCount", "requestFormID=http://localhost/StockCount"))
+        page.Upload("count.csv", ValidFile)
+        page.Post(Nothing, Nothing, "btnImport=Import", "ddlDisplay=1")
+
+        Assert.Contains("window.parent.opener.document.location.href='http%3a%2f%2flocalhost%2fStockCount.aspx?Action=1", page.Html)
+    End Sub
+
+    <Fact>
     Public Sub ImportIntoAMissingDocumentWritesNothing()
         Dim count As String = Query("SELECT COUNT(*) FROM docdetail").Single()
         Dim page As New PageBrowser(UploadTests.Query.Replace("DocumentID=1&", "DocumentID=999&"))
