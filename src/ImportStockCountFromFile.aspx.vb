@@ -182,19 +182,19 @@ Partial Class Inventory_ImportStockCountFromFile
                 RecordCount = stockCountList.Count
             End If
 
-            MaxPage = CInt(Convert.ToDouble(String.Format("{0:N}", Math.Ceiling(CDbl(RecordCount / pageSize)))))
+            MaxPage = CInt(Math.Ceiling(RecordCount / pageSize))
 
             If (pageNo > MaxPage) Then
                 pageNo = MaxPage
-                dbpageCurrentRow = (MaxPage - 1) * Convert.ToInt32(pageSize)
+                dbpageCurrentRow = (MaxPage - 1) * pageSize
             Else
-                dbpageCurrentRow = (pageNo - 1) * Convert.ToInt32(pageSize)
+                dbpageCurrentRow = (pageNo - 1) * pageSize
             End If
 
             If (pageNo = MaxPage) Then
-                dbpageEndRow = Convert.ToInt32(RecordCount) - 1
+                dbpageEndRow = RecordCount - 1
             Else
-                dbpageEndRow = dbpageCurrentRow + (Convert.ToInt32(pageSize) - 1)
+                dbpageEndRow = dbpageCurrentRow + (pageSize - 1)
             End If
 
             Dim style_row As String = ""
@@ -409,7 +409,7 @@ Partial Class Inventory_ImportStockCountFromFile
 
         Dim errorText As String = ""
         Dim dtDDL As New DataTable()
-        Dim stockCountList As New List(Of ImportCountStockMaterial_Data)
+        Dim stockCountList As List(Of ImportCountStockMaterial_Data)
 
         stockCountList = Session("StockCountDataFromFile")
 
