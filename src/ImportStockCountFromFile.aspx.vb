@@ -107,7 +107,7 @@ Partial Class Inventory_ImportStockCountFromFile
         Dim url_link As String = ""
         Dim tmp_url As String = ""
 
-        Dim canInsertData As Boolean
+        Dim displayOnlyCanNotImport As Boolean
 
         Dim i As Integer
         Dim p As Integer
@@ -133,9 +133,9 @@ Partial Class Inventory_ImportStockCountFromFile
         Dim dbpageEndRow As Integer = 0
 
         If (chkDisplayOnlyCanNotImport.Visible And chkDisplayOnlyCanNotImport.Checked = True) Then
-            canInsertData = True
+            displayOnlyCanNotImport = True
         Else
-            canInsertData = False
+            displayOnlyCanNotImport = False
         End If
 
         url_link = requestFormID & ".aspx?" & pms_url
@@ -144,7 +144,7 @@ Partial Class Inventory_ImportStockCountFromFile
 
         Dim rowClass As Integer = 0
         Dim strHTML As New System.Text.StringBuilder()
-        Dim readMore As Boolean
+        Dim canImport As Boolean
 
         strHTML.Append("<table class=""adminlist"" cellspacing=""1"">")
         strHTML.Append("<thead>")
@@ -161,13 +161,13 @@ Partial Class Inventory_ImportStockCountFromFile
 
         strHTML.Append("<tbody>")
 
-        readMore = True
+        canImport = True
 
         If (pageNo <= 0) Then pageNo = 1
 
         If (stockCountList.Count > 0) Then
 
-            If (canInsertData) Then
+            If (displayOnlyCanNotImport) Then
                 Dim totalCanNotInsertedData As Integer = 0
                 Dim idx As Integer
 
@@ -199,7 +199,7 @@ Partial Class Inventory_ImportStockCountFromFile
 
             Dim style_row As String = ""
 
-            If (canInsertData = False) Then
+            If (displayOnlyCanNotImport = False) Then
 
                 For i = dbpageCurrentRow To dbpageEndRow
                     If (rowClass = 0) Then
@@ -212,7 +212,7 @@ Partial Class Inventory_ImportStockCountFromFile
 
                     If (stockCountList.Item(i).CanInsertData = False) Then
                         style_row = "color: Red;"
-                        readMore = False
+                        canImport = False
                     Else
                         style_row = ""
                     End If
@@ -245,7 +245,7 @@ Partial Class Inventory_ImportStockCountFromFile
 
                             If (stockCountList.Item(i).CanInsertData = False) Then
                                 style_row = "color: Red;"
-                                readMore = False
+                                canImport = False
                             Else
                                 style_row = ""
                             End If
@@ -304,7 +304,7 @@ Partial Class Inventory_ImportStockCountFromFile
 
         responseText.InnerHtml = strHTML.ToString()
 
-        If (Not readMore) Then
+        If (Not canImport) Then
             btnImport.Enabled = False
 
             If (displayErrorMessage = True) Then
@@ -432,8 +432,8 @@ Partial Class Inventory_ImportStockCountFromFile
         Try
             If (POSInventoryPOROModule.POSInventoryPOROModule.StockCount_AddDocDetailFromStockCountList(objDB, objCnn, documentID, documentShopID, stockCountList, errorText)) Then
 
-                Dim urlIframe As String = System.Web.HttpUtility.UrlEncode(requestFormID) & ".aspx?Action=1" & pms_url
-                Dim js As String = "window.parent.opener.document.location.href='" & System.Web.HttpUtility.JavaScriptStringEncode(urlIframe) & "';window.close();"
+                Dim openerUrl As String = System.Web.HttpUtility.UrlEncode(requestFormID) & ".aspx?Action=1" & pms_url
+                Dim js As String = "window.parent.opener.document.location.href='" & System.Web.HttpUtility.JavaScriptStringEncode(openerUrl) & "';window.close();"
                 Me.Page.ClientScript.RegisterStartupScript(Me.GetType(), "KEY", js, True)
             Else
                 Page.ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!เกิดข้อผิลพลาดในการ Import File : " & System.Web.HttpUtility.JavaScriptStringEncode(errorText) & "');", True)
